@@ -345,13 +345,3 @@ Partial Class fenlerenRibbon
     Friend WithEvents chkBeschriftung As Microsoft.Office.Tools.Ribbon.RibbonCheckBox
     Friend WithEvents cmbLanguage As Microsoft.Office.Tools.Ribbon.RibbonGallery
 End Class
-
-Partial Class ThisRibbonCollection
-
-    <System.Diagnostics.DebuggerNonUserCode()> _
-    Friend ReadOnly Property fenlerenRibbon() As ODBCDataToExcel.fenlerenRibbon
-        Get
-            Return Me.GetRibbon(Of ODBCDataToExcel.fenlerenRibbon)()
-        End Get
-    End Property
-End Class

@@ -1,0 +1,3 @@
+Public Class frmData
+
+End Class

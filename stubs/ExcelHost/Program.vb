@@ -1,0 +1,10 @@
+' Stand-in for Excel (host program: plain stand-in, see README): its start. The argument names the
+' add-in's assembly; without one it is ODBCDataToExcel.dll beside this program.
+Public Module Program
+    <STAThread>
+    Public Sub Main(args As String())
+        Dim addInPath = If(args.Length > 0, args(0), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ODBCDataToExcel.dll"))
+        Dim host As New AddInHost(Reflection.Assembly.LoadFrom(addInPath))
+        Application.Run(New HostWindow(host))
+    End Sub
+End Module
