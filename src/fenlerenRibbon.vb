@@ -184,6 +184,7 @@ Public Class fenlerenRibbon
             odbcnamen = New String() {}
         Else
             odbcnamen = skey.GetValueNames()
+            skey.Close()
         End If
 
         Dim DSNAnzeige As String = ""
