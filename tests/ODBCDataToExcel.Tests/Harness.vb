@@ -1,0 +1,152 @@
+' The tests' own data source, the add-in loaded once as the start loads it, and the answering of the
+' modal windows that the add-in opens.
+Imports System.Data.Odbc
+Imports ExcelHost
+Imports Microsoft.Office.Interop.Excel
+Imports Microsoft.Win32
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Friend Module Harness
+    Friend Const Dsn As String = "FenTest"
+    Friend Const DsnKey As String = "SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources"
+    Friend ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "fenleren-tests-" & Process.GetCurrentProcess().Id)
+    Private loaded As AddInHost
+
+    ''' <summary>The add-in, loaded on first use after the test data source is made and listed.</summary>
+    Friend ReadOnly Property Host As AddInHost
+        Get
+            If loaded Is Nothing Then
+                MakeDataSource()
+                Preserve(DsnKey)
+                Preserve("SOFTWARE\lorraRo")
+                WriteDsns(Dsn)
+                loaded = New AddInHost(GetType(fenlerenRibbon).Assembly)
+            End If
+            Return loaded
+        End Get
+    End Property
+
+    Friend ReadOnly Property Ribbon As fenlerenRibbon
+        Get
+            Return Host.Ribbons.OfType(Of fenlerenRibbon)().Single()
+        End Get
+    End Property
+
+    Friend ReadOnly Property Sheet As Worksheet
+        Get
+            Return Host.Application.ActiveWorkbook.ActiveSheet
+        End Get
+    End Property
+
+    Friend Function Cell(row As Integer, column As Integer) As Object
+        Return CType(Sheet.Cells(row, column), Range).Value
+    End Function
+
+    ''' <summary>Kunden holds 25 rows, Leer none, the view Berliner the even ones.</summary>
+    Private Sub MakeDataSource()
+        IO.Directory.CreateDirectory(Folder)
+        Dim ini = IO.Path.Combine(Folder, "odbc.ini")
+        IO.File.WriteAllText(ini, "[" & Dsn & "]" & vbLf & "Driver=SQLite3" & vbLf & "Database=" & IO.Path.Combine(Folder, "test.db") & vbLf)
+        Environment.SetEnvironmentVariable("ODBCINI", ini)
+        Using connection As New OdbcConnection("DSN=" & Dsn)
+            connection.Open()
+            For Each statement In {"CREATE TABLE Kunden (id INTEGER, name TEXT, ort TEXT)", "CREATE TABLE Leer (x INTEGER)",
+                                   "CREATE VIEW Berliner AS SELECT * FROM Kunden WHERE ort = 'Berlin'"}
+                Call New OdbcCommand(statement, connection).ExecuteNonQuery()
+            Next
+            For i As Integer = 1 To 25
+                Dim insert As New OdbcCommand("INSERT INTO Kunden VALUES (?, ?, ?)", connection)
+                insert.Parameters.AddWithValue("id", i)
+                insert.Parameters.AddWithValue("name", "Kunde " & i)
+                insert.Parameters.AddWithValue("ort", If(i Mod 2 = 0, "Berlin", "Hamburg"))
+                insert.ExecuteNonQuery()
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>Puts the key's values back as they were when the test run ends.</summary>
+    Private Sub Preserve(keyPath As String)
+        Dim saved As New Dictionary(Of String, Object)
+        Using key = Registry.CurrentUser.CreateSubKey(keyPath)
+            For Each name In key.GetValueNames()
+                saved(name) = key.GetValue(name)
+            Next
+        End Using
+        AddHandler AppDomain.CurrentDomain.ProcessExit,
+            Sub()
+                Using key = Registry.CurrentUser.CreateSubKey(keyPath)
+                    For Each name In key.GetValueNames()
+                        key.DeleteValue(name)
+                    Next
+                    For Each value In saved
+                        key.SetValue(value.Key, value.Value)
+                    Next
+                End Using
+            End Sub
+    End Sub
+
+    ''' <summary>Lists exactly these data sources under the key that the add-in reads.</summary>
+    Friend Sub SetDsns(ParamArray names As String())
+        If loaded Is Nothing Then Call Host.ToString()
+        WriteDsns(names)
+    End Sub
+
+    Private Sub WriteDsns(ParamArray names As String())
+        Using key = Registry.CurrentUser.CreateSubKey(DsnKey)
+            For Each name In key.GetValueNames()
+                key.DeleteValue(name)
+            Next
+            For Each name In names
+                key.SetValue(name, "SQLite3")
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>Sets the language of the add-in's messages, once it is loaded.</summary>
+    Friend Sub UseLanguage(language As String)
+        If loaded Is Nothing Then Call Host.ToString()
+        Sprache = language
+    End Sub
+
+    ''' <summary>Chooses the test data source as a user does and empties the sheet and the choices.</summary>
+    Friend Sub ChooseTestDsn()
+        UseLanguage("DE")
+        Ribbon.cmdODBC.Text = Dsn
+        Ribbon.cmdODBC.PerformTextChanged()
+        Ribbon.cmdTable.Text = ""
+        Ribbon.cmdView.Text = ""
+        Ribbon.cmdProzeduren.Text = ""
+        Sheet.Cells.Clear()
+    End Sub
+
+    ''' <summary>Runs the action while a timer on this thread answers the modal windows that open meanwhile: each
+    ''' message box is recorded and closed with the answer, any other modal window goes to handle.
+    ''' Returns the texts of the message boxes.</summary>
+    Friend Function Answering(action As Action, Optional handle As Action(Of Form) = Nothing, Optional answer As DialogResult = DialogResult.OK) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim seen As New HashSet(Of Form)(System.Windows.Forms.Application.OpenForms.Cast(Of Form)())
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick,
+                Sub()
+                    Dim opened = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal AndAlso Not seen.Contains(f)).ToList()
+                    Dim boxes = opened.Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                    For Each box In boxes
+                        seen.Add(box)
+                        texts.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
+                        box.DialogResult = answer
+                    Next
+                    ' A window is handed on only once no message box stands over it.
+                    For Each window In If(boxes.Count = 0, opened, New List(Of Form))
+                        seen.Add(window)
+                        timer.Stop()
+                        handle(window)
+                        timer.Start()
+                    Next
+                End Sub
+            timer.Start()
+            action()
+        End Using
+        Return texts
+    End Function
+End Module
