@@ -1,4 +1,5 @@
 ' Jobs 4 to 7: choosing a data source or a .udl file, choosing a table or view, and showing its data.
+<Collection("Add-in")>
 Public Class DataTests
 
     Private Shared Function Labels(items As List(Of Microsoft.Office.Tools.Ribbon.RibbonDropDownItem)) As String()

@@ -1,6 +1,7 @@
 ' Jobs 8, 9, 3 and 12: the SQL dialog, the buy dialog, adding a data source and the vendor page.
 Imports Microsoft.Win32
 
+<Collection("Add-in")>
 Public Class DialogTests
 
     Private Shared Sub ChooseKunden()

@@ -5,7 +5,41 @@ Imports ExcelHost
 Imports Microsoft.Office.Interop.Excel
 Imports Microsoft.Win32
 
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+''' <summary>One collection for every test class: they share the loaded add-in, and the registry
+''' values that the tests change are put back, and their files removed, when the last of them has run.</summary>
+<CollectionDefinition("Add-in")>
+Public Class AddInCollection
+    Implements ICollectionFixture(Of RegistryValues)
+End Class
+
+Public Class RegistryValues
+    Implements IDisposable
+
+    Private ReadOnly saved As New Dictionary(Of String, Dictionary(Of String, Object))
+
+    Public Sub New()
+        For Each keyPath In {DsnKey, "SOFTWARE\lorraRo"}
+            Using key = Registry.CurrentUser.CreateSubKey(keyPath)
+                saved(keyPath) = key.GetValueNames().ToDictionary(Function(n) n, Function(n) key.GetValue(n))
+            End Using
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each entry In saved
+            Using key = Registry.CurrentUser.CreateSubKey(entry.Key)
+                For Each name In key.GetValueNames()
+                    key.DeleteValue(name)
+                Next
+                For Each value In entry.Value
+                    key.SetValue(value.Key, value.Value)
+                Next
+                key.Flush()
+            End Using
+        Next
+        If IO.Directory.Exists(Folder) Then IO.Directory.Delete(Folder, True)
+    End Sub
+End Class
 
 Friend Module Harness
     Friend Const Dsn As String = "FenTest"
@@ -18,8 +52,6 @@ Friend Module Harness
         Get
             If loaded Is Nothing Then
                 MakeDataSource()
-                Preserve(DsnKey)
-                Preserve("SOFTWARE\lorraRo")
                 WriteDsns(Dsn)
                 loaded = New AddInHost(GetType(fenlerenRibbon).Assembly)
             End If
@@ -63,27 +95,6 @@ Friend Module Harness
                 insert.ExecuteNonQuery()
             Next
         End Using
-    End Sub
-
-    ''' <summary>Puts the key's values back as they were when the test run ends.</summary>
-    Private Sub Preserve(keyPath As String)
-        Dim saved As New Dictionary(Of String, Object)
-        Using key = Registry.CurrentUser.CreateSubKey(keyPath)
-            For Each name In key.GetValueNames()
-                saved(name) = key.GetValue(name)
-            Next
-        End Using
-        AddHandler AppDomain.CurrentDomain.ProcessExit,
-            Sub()
-                Using key = Registry.CurrentUser.CreateSubKey(keyPath)
-                    For Each name In key.GetValueNames()
-                        key.DeleteValue(name)
-                    Next
-                    For Each value In saved
-                        key.SetValue(value.Key, value.Value)
-                    Next
-                End Using
-            End Sub
     End Sub
 
     ''' <summary>Lists exactly these data sources under the key that the add-in reads.</summary>

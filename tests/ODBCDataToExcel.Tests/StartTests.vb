@@ -3,6 +3,7 @@
 Imports System.Globalization
 Imports Microsoft.Win32
 
+<Collection("Add-in")>
 Public Class StartTests
 
     Private Shared Sub LoadUnder(culture As String)
