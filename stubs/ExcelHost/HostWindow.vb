@@ -137,9 +137,14 @@ Public Class HostWindow
         Try
             handler()
         Catch ex As Exception
-            MessageBox.Show(ex.ToString(), "ODBCDataToExcel", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ShowError(ex)
         End Try
         SyncAll()
+    End Sub
+
+    ''' <summary>Shows an exception from the add-in, as Office does, and goes on.</summary>
+    Public Shared Sub ShowError(ex As Exception)
+        MessageBox.Show(ex.ToString(), "ODBCDataToExcel", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
     ''' <summary>Shows what the add-in has set on its controls and in the sheet.</summary>

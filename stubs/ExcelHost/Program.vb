@@ -5,6 +5,8 @@ Public Module Program
     Public Sub Main(args As String())
         Dim addInPath = If(args.Length > 0, args(0), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ODBCDataToExcel.dll"))
         Dim host As New AddInHost(Reflection.Assembly.LoadFrom(addInPath))
+        ' An exception from a handler of the add-in's own windows is shown too.
+        AddHandler Application.ThreadException, Sub(sender, e) HostWindow.ShowError(e.Exception)
         Application.Run(New HostWindow(host))
     End Sub
 End Module

@@ -43,7 +43,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub Start_WithAWrongSerial_StaysInDemoMode()
-        Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\lorraRo", "Seriel", "1ZU-0-X0G-P0KA-XG0C-falsch")
+        Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\lorraRo", "Seriel", "falsch-123")
         LoadUnder("de-DE")
         Assert.True(Ribbon.btnDemo.Visible)
         Assert.True(DemoVersion)
