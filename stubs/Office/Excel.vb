@@ -152,12 +152,10 @@ Namespace Microsoft.Office.Interop.Excel
 
         ''' <summary>Writes the recordset's rows from its current one to its end, starting at this
         ''' cell, and returns how many rows it wrote.</summary>
-        Public Function CopyFromRecordset(data As Object, Optional maxRows As Object = Nothing, Optional maxColumns As Object = Nothing) As Integer
+        Public Function CopyFromRecordset(data As Object) As Integer
             Dim written As Integer = 0
-            Dim columns As Integer = data.Fields.Count
-            If maxColumns IsNot Nothing Then columns = Math.Min(columns, CInt(maxColumns))
-            Do Until data.EOF OrElse (maxRows IsNot Nothing AndAlso written >= CInt(maxRows))
-                For c As Integer = 0 To columns - 1
+            Do Until data.EOF
+                For c As Integer = 0 To data.Fields.Count - 1
                     Me.Item(written + 1, c + 1) = data.Fields(c).Value
                 Next
                 written += 1
