@@ -50,7 +50,7 @@ Public Class fenlerenRibbon
                 cmdTable.Label = "Tabellen"
                 cmdTable.ScreenTip = "Tabellenauswahl"
                 cmdTable.SuperTip = "Zeigt Ihnen alle ausgelesenen Tabellen an"
-                cmdODBC.SuperTip = "Zeigt Ihnen alle Tabellen der Datenbank an"
+                cmdTable.SuperTip = "Zeigt Ihnen alle Tabellen der Datenbank an"
                 cmdView.Label = "Abfragen"
                 cmdView.ScreenTip = "Abfrageauswahl"
                 cmdView.SuperTip = "Zeigt Ihnen alle Abfragen der Datenbank an"
@@ -102,7 +102,7 @@ Public Class fenlerenRibbon
                 cmdTable.Label = "Tables"
                 cmdTable.ScreenTip = "Select tables"
                 cmdTable.SuperTip = "Show all tables in database"
-                cmdODBC.SuperTip = "Show all tables in database"
+                cmdTable.SuperTip = "Show all tables in database"
                 cmdView.Label = "Views"
                 cmdView.ScreenTip = "Select view"
                 cmdView.SuperTip = "Show all views in database"
@@ -334,11 +334,10 @@ Public Class fenlerenRibbon
                     For lIndex = 1 To rsSchema.RecordCount
                         Dim objComboItem As RibbonDropDownItem
                         objComboItem = Globals.Factory.GetRibbonFactory.CreateRibbonDropDownItem
-                        ' Drops the last two characters of every procedure name, so "GetOrders;1"
-                        ' becomes "GetOrders". A name shorter than two characters gives Mid a
-                        ' negative length, and the listing ends in the error message below.
-                        strProcName = Mid(rsSchema.Fields("PROCEDURE_NAME").Value, 1, Len(rsSchema.Fields("PROCEDURE_NAME").Value) - 2)
-                        If rsSchema.Fields("PROCEDURE_SCHEMA").Value <> "sys".ToLower Then
+                        ' Drops a version suffix, so "GetOrders;1" becomes "GetOrders". A name
+                        ' without one stays as it is.
+                        strProcName = Split(rsSchema.Fields("PROCEDURE_NAME").Value, ";")(0)
+                        If IsDBNull(rsSchema.Fields("PROCEDURE_SCHEMA").Value) OrElse rsSchema.Fields("PROCEDURE_SCHEMA").Value <> "sys".ToLower Then
                             If IsDBNull(rsSchema.Fields("PROCEDURE_SCHEMA").Value) Then
                                 objComboItem.Label = strProcName
                             Else
@@ -372,6 +371,7 @@ Public Class fenlerenRibbon
             End If
             'Destroy the catalog.
             cat = Nothing
+            cnNew.Close()
             f.Close()
         Catch objException As Exception
 
@@ -381,10 +381,13 @@ Public Class fenlerenRibbon
                 Case Else '### ENGLISCHE SPRACHE ###
                     MsgBox("Could not open Database" + vbCrLf + objException.Message, MsgBoxStyle.Critical, "Note")
             End Select
+            If cnNew.State = 1 Then cnNew.Close()
             f.Close()
         End Try
     End Sub
     Private Sub cmdODBC_TextChanged(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles cmdODBC.TextChanged
+        ' A chosen DSN replaces a .udl file opened before, for the lists and for the reads.
+        Connect = ""
         Call DatenbankInhalt("")
     End Sub
 
@@ -418,30 +421,30 @@ Public Class fenlerenRibbon
         Dim lIndex As Long = 0
         Dim cAutoFilter As Long = 0, cBuchstabe As Long = 1
         Dim f As New frmData
-        With cn
-            ' ADO rejects a new ConnectionString on an open connection, so the shared cn is closed
-            ' first.
-            If .State = 1 Then
-                .Close()
-            End If
-            ' Connect is set by btnFile and cleared only by DSNAnzeigen. While it holds a path,
-            ' every read uses the UDL file and ignores cmdODBC.
-            If [Connect] = "" Then
-                .ConnectionString = "DSN=" & cmdODBC.Text
-            Else
-                .ConnectionString = "FILE NAME=" & [Connect] & ";"
-            End If
-            .CommandTimeout = 30
-            ' Keep the client cursor so that RecordCount and CopyFromRecordset see the whole
-            ' result.
-            .CursorLocation = ADODB.CursorLocationEnum.adUseClient
-            ' The connection opens before the Try and before the form shows, so an error here goes
-            ' to the caller rather than to the messages below.
-            .Open()
-            f.Show()
-            f.TopMost = True
-        End With
         Try
+            With cn
+                ' ADO rejects a new ConnectionString on an open connection, so the shared cn is
+                ' closed first.
+                If .State = 1 Then
+                    .Close()
+                End If
+                ' Connect is set by btnFile and cleared by DSNAnzeigen and by choosing a DSN. While
+                ' it holds a path, every read uses the UDL file and ignores cmdODBC.
+                If [Connect] = "" Then
+                    .ConnectionString = "DSN=" & cmdODBC.Text
+                Else
+                    .ConnectionString = "FILE NAME=" & [Connect] & ";"
+                End If
+                .CommandTimeout = 30
+                ' Keep the client cursor so that RecordCount and CopyFromRecordset see the whole
+                ' result.
+                .CursorLocation = ADODB.CursorLocationEnum.adUseClient
+                ' The connection opens before the form shows. An error here goes to the messages
+                ' below.
+                .Open()
+                f.Show()
+                f.TopMost = True
+            End With
             If cn.State = 1 Then
                 If DemoVersion = True Then
                     ' In the demo the recordset stops after maxRecords rows.
@@ -461,7 +464,7 @@ Public Class fenlerenRibbon
                             .Application.ScreenUpdating = False
                         End If
                         ' Manual calculation during the copy avoids recalculating per cell. It is
-                        ' set back to automatic at the end of this block.
+                        ' set back to automatic at the end of this block, or on an error below.
                         .Application.Calculation = XlCalculation.xlCalculationManual
                         .Application.Cursor = Excel.XlMousePointer.xlWait
 
@@ -530,6 +533,12 @@ Public Class fenlerenRibbon
                 Case Else '### ENGLISCHE SPRACHE ###
                     MsgBox("Error reading", MsgBoxStyle.Critical, "Note")
             End Select
+            With Globals.ThisAddIn.Application
+                .ScreenUpdating = True
+                .Calculation = XlCalculation.xlCalculationAutomatic
+                .Cursor = Excel.XlMousePointer.xlDefault
+            End With
+            If rs.State = 1 Then rs.Close()
             f.Close()
         End Try
     End Sub

@@ -90,14 +90,19 @@ Namespace ADODB
         Friend Sub New(names As String(), rows As List(Of Object()))
             Me.Names = names
             Me.Rows = rows
+            _State = 1
         End Sub
+
+        ''' <summary>0 closed, 1 open.</summary>
+        Public ReadOnly Property State As Integer
 
         ''' <summary>The most rows that Open reads; 0 reads them all.</summary>
         Public Property MaxRecords As Integer
 
         ''' <summary>Reads the whole result of the source: a bare table or view name reads all of
-        ''' it, other text runs as given.</summary>
+        ''' it, other text runs as given. An open recordset must be closed first, as in ADO.</summary>
         Public Sub Open(source As Object, activeConnection As Object, Optional cursorType As CursorTypeEnum = CursorTypeEnum.adOpenUnspecified, Optional lockType As LockTypeEnum = LockTypeEnum.adLockReadOnly)
+            If State = 1 Then Throw New InvalidOperationException("Operation is not allowed when the object is open.")
             Dim text = CStr(source).Trim()
             If Not text.Any(AddressOf Char.IsWhiteSpace) Then text = "SELECT * FROM " & text
             Using command = CType(activeConnection, Connection).CreateCommand(text), reader = command.ExecuteReader()
@@ -110,6 +115,7 @@ Namespace ADODB
                 End While
             End Using
             Position = 0
+            _State = 1
         End Sub
 
         Public ReadOnly Property EOF As Boolean
@@ -138,6 +144,7 @@ Namespace ADODB
             Names = {}
             Rows = New List(Of Object())
             Position = 0
+            _State = 0
         End Sub
     End Class
 

@@ -151,11 +151,13 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         ''' <summary>Writes the recordset's rows from its current one to its end, starting at this
-        ''' cell, and returns how many rows it wrote.</summary>
+        ''' cell, and returns how many rows it wrote. As in Excel, a binary (OLE object) field
+        ''' makes it fail.</summary>
         Public Function CopyFromRecordset(data As Object) As Integer
             Dim written As Integer = 0
             Do Until data.EOF
                 For c As Integer = 0 To data.Fields.Count - 1
+                    If TypeOf data.Fields(c).Value Is Byte() Then Throw New System.Runtime.InteropServices.COMException("CopyFromRecordset cannot copy the binary field " & data.Fields(c).Name & ".")
                     Me.Item(written + 1, c + 1) = data.Fields(c).Value
                 Next
                 written += 1

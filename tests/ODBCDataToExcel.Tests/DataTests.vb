@@ -1,4 +1,7 @@
 ' Jobs 4 to 7: choosing a data source or a .udl file, choosing a table or view, and showing its data.
+Imports System.Data.Odbc
+Imports Microsoft.Office.Interop.Excel
+
 <Collection("Add-in")>
 Public Class DataTests
 
@@ -28,12 +31,18 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub ChooseDsn_ListsTablesAndViews()
+    Public Sub ChooseDsn_ListsTablesViewsAndProcedures()
         ChooseTestDsn()
         Assert.Equal({"Kunden", "Leer"}, Labels(Ribbon.cmdTable.Items))
         Assert.Equal({"Berliner"}, Labels(Ribbon.cmdView.Items))
         Assert.Empty(Ribbon.cmdProzeduren.Items)
         Assert.Equal("DSN=" & Dsn, sGlobals)
+
+        ' MariaDB's driver gives its procedures no schema.
+        StartMariaDb()
+        Ribbon.cmdODBC.Text = MariaDsn
+        Assert.Empty(Answering(AddressOf Ribbon.cmdODBC.PerformTextChanged))
+        Assert.Equal({"Monatsabschluss"}, Labels(Ribbon.cmdProzeduren.Items))
     End Sub
 
     <Fact>
@@ -51,17 +60,32 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub OpenUdl_ListsTheTablesAndLaterReadsUseTheFile()
+    Public Sub OpenUdl_ListsTheTablesAndLaterReadsUseTheFileUntilADsnIsChosen()
         ChooseTestDsn()
-        Assert.Empty(OpenUdl("Provider=MSDASQL.1;Persist Security Info=False;Data Source=" & Dsn))
-        Assert.Equal("", Ribbon.cmdODBC.Text)
-        Assert.Equal({"Kunden", "Leer"}, Labels(Ribbon.cmdTable.Items))
-        Assert.Equal({"Berliner"}, Labels(Ribbon.cmdView.Items))
+        Dim lager = IO.Path.Combine(Folder, "lager.db")
+        Using connection As New OdbcConnection("Driver=SQLite3;Database=" & lager)
+            connection.Open()
+            For Each statement In {"CREATE TABLE Lager (artikel TEXT)", "INSERT INTO Lager VALUES ('Schraube')", "CREATE VIEW Schrauben AS SELECT * FROM Lager"}
+                Call New OdbcCommand(statement, connection).ExecuteNonQuery()
+            Next
+        End Using
+        Try
+            Assert.Empty(OpenUdl("Provider=MSDASQL.1;Persist Security Info=False;Extended Properties=""Driver=SQLite3;Database=" & lager & """"))
+            Assert.Equal("", Ribbon.cmdODBC.Text)
+            Assert.Equal({"Lager"}, Labels(Ribbon.cmdTable.Items))
+            Assert.Equal({"Schrauben"}, Labels(Ribbon.cmdView.Items))
 
-        Ribbon.cmdView.Text = "Berliner"
-        Assert.Empty(Answering(Sub() Show()))
-        Assert.Equal("Kunde 2", Cell(2, 2))
-        Ribbon.btnReading.PerformClick()
+            Ribbon.cmdView.Text = "Schrauben"
+            Assert.Empty(Answering(Sub() Show()))
+            Assert.Equal("Schraube", Cell(2, 1))
+
+            ChooseTestDsn()
+            Ribbon.cmdTable.Text = "Kunden"
+            Assert.Empty(Answering(Sub() Show()))
+            Assert.Equal("Kunde 1", Cell(2, 2))
+        Finally
+            Ribbon.btnReading.PerformClick()
+        End Try
     End Sub
 
     <Fact>
@@ -122,5 +146,22 @@ Public Class DataTests
         Ribbon.cmdProzeduren.Text = "Monatsabschluss"
         Assert.StartsWith("Fehler mein Lesen der Daten" & vbCrLf, Assert.Single(Answering(Sub() Show())))
         Assert.Null(Cell(1, 1))
+
+        ' Excel can't copy a picture field: the read fails halfway, and Excel and the next read are as before.
+        StartMariaDb()
+        Ribbon.cmdODBC.Text = MariaDsn
+        Ribbon.cmdProzeduren.Text = ""
+        Ribbon.cmdTable.Text = "Bilder"
+        Assert.StartsWith("Fehler mein Lesen der Daten" & vbCrLf, Assert.Single(Answering(Sub() Show())))
+        Assert.True(Host.Application.ScreenUpdating)
+        Assert.Equal(XlCalculation.xlCalculationAutomatic, Host.Application.Calculation)
+        Assert.Equal(XlMousePointer.xlDefault, Host.Application.Cursor)
+        Ribbon.cmdODBC.Text = Dsn
+        Ribbon.cmdTable.Text = "Kunden"
+        Assert.Empty(Answering(Sub() Show()))
+        Assert.Equal("Kunde 1", Cell(2, 2))
+
+        Ribbon.cmdODBC.Text = "GibtEsNicht"
+        Assert.StartsWith("Fehler mein Lesen der Daten" & vbCrLf, Assert.Single(Answering(Sub() Show())))
     End Sub
 End Class

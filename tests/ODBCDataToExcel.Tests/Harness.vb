@@ -37,15 +37,18 @@ Public Class RegistryValues
                 key.Flush()
             End Using
         Next
+        StopMariaDb()
         If IO.Directory.Exists(Folder) Then IO.Directory.Delete(Folder, True)
     End Sub
 End Class
 
 Friend Module Harness
     Friend Const Dsn As String = "FenTest"
+    Friend Const MariaDsn As String = "FenMaria"
     Friend Const DsnKey As String = "SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources"
     Friend ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "fenleren-tests-" & Process.GetCurrentProcess().Id)
     Private loaded As AddInHost
+    Private mariaDb As Process
 
     ''' <summary>The add-in, loaded on first use after the test data source is made and listed.</summary>
     Friend ReadOnly Property Host As AddInHost
@@ -79,7 +82,8 @@ Friend Module Harness
     Private Sub MakeDataSource()
         IO.Directory.CreateDirectory(Folder)
         Dim ini = IO.Path.Combine(Folder, "odbc.ini")
-        IO.File.WriteAllText(ini, "[" & Dsn & "]" & vbLf & "Driver=SQLite3" & vbLf & "Database=" & IO.Path.Combine(Folder, "test.db") & vbLf)
+        IO.File.WriteAllText(ini, "[" & Dsn & "]" & vbLf & "Driver=SQLite3" & vbLf & "Database=" & IO.Path.Combine(Folder, "test.db") & vbLf &
+                             "[" & MariaDsn & "]" & vbLf & "Driver=MariaDB Unicode" & vbLf & "Socket=" & IO.Path.Combine(Folder, "mariadb.sock") & vbLf & "User=root" & vbLf & "Database=fen" & vbLf)
         Environment.SetEnvironmentVariable("ODBCINI", ini)
         Using connection As New OdbcConnection("DSN=" & Dsn)
             connection.Open()
@@ -95,6 +99,38 @@ Friend Module Harness
                 insert.ExecuteNonQuery()
             Next
         End Using
+    End Sub
+
+    ''' <summary>Starts a MariaDB server of the tests' own on a socket in their folder, behind MariaDsn:
+    ''' its driver gives procedures no schema. Its database fen holds the procedure Monatsabschluss and
+    ''' the table Bilder with a picture.</summary>
+    Friend Sub StartMariaDb()
+        If mariaDb IsNot Nothing Then Return
+        Dim data = IO.Path.Combine(Folder, "mariadb")
+        Process.Start("sh", "-c ""mariadb-install-db --no-defaults --auth-root-authentication-method=normal --datadir=" & data & " > " & data & ".log 2>&1""").WaitForExit()
+        mariaDb = Process.Start("sh", "-c ""exec mariadbd --no-defaults --user=root --skip-networking --datadir=" & data & " --socket=" & data & ".sock >> " & data & ".log 2>&1""")
+        Dim connection As New OdbcConnection("Driver=MariaDB Unicode;Socket=" & data & ".sock;User=root")
+        Dim waited = Stopwatch.StartNew()
+        Do
+            Try
+                connection.Open()
+                Exit Do
+            Catch ex As OdbcException When waited.Elapsed.TotalSeconds < 30
+                Threading.Thread.Sleep(200)
+            End Try
+        Loop
+        Using connection
+            For Each statement In {"CREATE DATABASE fen", "CREATE PROCEDURE fen.Monatsabschluss() SELECT 1",
+                                   "CREATE TABLE fen.Bilder (name TEXT, bild BLOB)", "INSERT INTO fen.Bilder VALUES ('Logo', x'89504E47')"}
+                Call New OdbcCommand(statement, connection).ExecuteNonQuery()
+            Next
+        End Using
+    End Sub
+
+    Friend Sub StopMariaDb()
+        If mariaDb Is Nothing Then Return
+        mariaDb.Kill()
+        mariaDb.WaitForExit()
     End Sub
 
     ''' <summary>Lists exactly these data sources under the key that the add-in reads.</summary>
