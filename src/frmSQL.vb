@@ -2,7 +2,7 @@ Imports System.Data.Odbc
 Public Class frmSQL
     Private sQuelle As String = ""
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        If InStr(1, txtSQL.Text, "Select") > 0 Then
+        If InStr(1, txtSQL.Text, "Select", CompareMethod.Text) > 0 Then
             SQL = txtSQL.Text
         Else
             Select Case Sprache
@@ -32,13 +32,15 @@ Public Class frmSQL
         '-seinem File gespeichert wemnden.                               -
         '******************************************************************
 
-        If InStr(1, SQL, "Select") = 0 Then
-            ' Text without "Select" is taken as a source name and wrapped in a full query. sQuelle
-            ' is set only here, and column picks rebuild the query from it.
+        If InStr(1, SQL, "Select", CompareMethod.Text) = 0 Then
+            ' Text without "Select" is taken as a source name and wrapped in a full query. Column
+            ' picks rebuild the query from sQuelle.
             txtSQL.Text = "Select * from " & SQL
             sQuelle = SQL
         Else
             txtSQL.Text = SQL
+            ' A full query keeps what follows its FROM as the source.
+            sQuelle = System.Text.RegularExpressions.Regex.Match(SQL, "(?is)\sfrom\s+(.*)").Groups(1).Value
         End If
 
         Dim cnODBC As DataSet = New System.Data.DataSet
@@ -81,7 +83,7 @@ Public Class frmSQL
         Next
 
 
-        If Len(sSeleAb) > 3 Then
+        If Len(sSeleAb) > 0 Then
             ' This cuts the trailing ", ", so "A, B, " becomes "A, B".
             sSeleAb = Mid(sSeleAb, 1, Len(sSeleAb) - 2)
             txtSQL.Text = "Select " & sSeleAb & " FROM " & sQuelle

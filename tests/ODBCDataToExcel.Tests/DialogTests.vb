@@ -32,6 +32,17 @@ Public Class DialogTests
         Assert.Equal(25, rows)
         Assert.Equal("Select name FROM Kunden", rebuilt)
         Assert.Equal({"name", "Kunde 1", "Kunde 20", Nothing, "Demo-Version"}, {Cell(1, 1), Cell(2, 1), Cell(21, 1), Cell(1, 2), Cell(23, 1)})
+
+        ' Opened again on that query, a ticked column keeps its source.
+        Answering(AddressOf Ribbon.btnSQL.PerformClick,
+                  Sub(f)
+                      Dim dialog = CType(f, frmSQL)
+                      dialog.chkRecord.SetItemChecked(1, True)
+                      dialog.chkRecord.SelectedIndex = 1
+                      rebuilt = dialog.txtSQL.Text
+                      dialog.Close()
+                  End Sub)
+        Assert.Equal("Select name FROM Kunden", rebuilt)
     End Sub
 
     <Fact>
