@@ -43,21 +43,21 @@ Public Class frmSQL
             sQuelle = System.Text.RegularExpressions.Regex.Match(SQL, "(?is)\sfrom\s+(.*)").Groups(1).Value
         End If
 
-        Dim cnODBC As DataSet = New System.Data.DataSet
+        Dim dsODBC As DataSet = New System.Data.DataSet
         Try
             ' The adapter opens and closes its own connection from the connection string in
             ' sGlobals. The table name "Table" must match the grid's DataMember.
-            Dim daODBC As System.Data.Odbc.OdbcDataAdapter = New System.Data.Odbc.OdbcDataAdapter(txtSQL.Text, sGlobals)
-            daODBC.Fill(cnODBC, "Table")
+            Dim daODBC As OdbcDataAdapter = New OdbcDataAdapter(txtSQL.Text, sGlobals)
+            daODBC.Fill(dsODBC, "Table")
             ' "*" is always the first entry, ahead of the source's own columns.
             chkRecord.Items.Add("*")
-            For lZaehler As Integer = 0 To cnODBC.Tables("Table").Columns.Count - 1
+            For lZaehler As Integer = 0 To dsODBC.Tables("Table").Columns.Count - 1
                 With chkRecord
-                    .Items.Add(cnODBC.Tables("Table").Columns(lZaehler).ToString)
+                    .Items.Add(dsODBC.Tables("Table").Columns(lZaehler).ToString)
                 End With
             Next
 
-            DBGrid.DataSource = cnODBC
+            DBGrid.DataSource = dsODBC
             DBGrid.DataMember = "Table"
         Catch ex As Exception
             Select Case Sprache
@@ -75,10 +75,8 @@ Public Class frmSQL
         Dim sSeleAb As String = ""
         ' The query is rebuilt from all checked items on each change, so text typed into txtSQL is
         ' overwritten.
-        For Each items In chkRecord.CheckedItems
-            Dim sWert As String
-            sWert = items
-            sSeleAb = sSeleAb & sWert & ", "
+        For Each item In chkRecord.CheckedItems
+            sSeleAb = sSeleAb & item & ", "
 
         Next
 
@@ -93,17 +91,15 @@ Public Class frmSQL
     End Sub
 
     Private Sub btnVorschau_Click(sender As Object, e As EventArgs) Handles btnVorschau.Click
-        Dim cnODBC As DataSet = New System.Data.DataSet
-        Dim daODBC As System.Data.Odbc.OdbcDataAdapter
-        Dim daSelect As OdbcConnection = New OdbcConnection
-        Dim sSQL1 As String = txtSQL.Text
+        Dim dsODBC As DataSet = New System.Data.DataSet
+        Dim daODBC As OdbcDataAdapter
         Try
             ' A fresh DataSet on each preview keeps earlier results from merging into the new
             ' ones.
-            daODBC = New System.Data.Odbc.OdbcDataAdapter(sSQL1, sGlobals)
-            daODBC.Fill(cnODBC, "Table")
+            daODBC = New OdbcDataAdapter(txtSQL.Text, sGlobals)
+            daODBC.Fill(dsODBC, "Table")
 
-            DBGrid.DataSource = cnODBC
+            DBGrid.DataSource = dsODBC
             DBGrid.DataMember = "Table"
 
         Catch
