@@ -191,7 +191,7 @@ Public Class fenlerenRibbon
 
         '### Ermittelt alle DSN-Schnittstellen ###
         cmdODBC.Items.Clear()
-        For Each odbc As Object In odbcnamen
+        For Each odbc As String In odbcnamen
             Dim objComboItem As RibbonDropDownItem
             objComboItem = Globals.Factory.GetRibbonFactory.CreateRibbonDropDownItem
             objComboItem.Label = odbc
@@ -337,7 +337,7 @@ Public Class fenlerenRibbon
                         ' Drops a version suffix, so "GetOrders;1" becomes "GetOrders". A name
                         ' without one stays as it is.
                         strProcName = Split(rsSchema.Fields("PROCEDURE_NAME").Value, ";")(0)
-                        If IsDBNull(rsSchema.Fields("PROCEDURE_SCHEMA").Value) OrElse rsSchema.Fields("PROCEDURE_SCHEMA").Value <> "sys".ToLower Then
+                        If IsDBNull(rsSchema.Fields("PROCEDURE_SCHEMA").Value) OrElse rsSchema.Fields("PROCEDURE_SCHEMA").Value <> "sys" Then
                             If IsDBNull(rsSchema.Fields("PROCEDURE_SCHEMA").Value) Then
                                 objComboItem.Label = strProcName
                             Else
@@ -419,7 +419,7 @@ Public Class fenlerenRibbon
     End Sub
     Private Sub DatenInhaltAnzeigen(ByVal sInhalt As String)
         Dim lIndex As Long = 0
-        Dim cAutoFilter As Long = 0, cBuchstabe As Long = 1
+        Dim cBuchstabe As Long = 1
         Dim f As New frmData
         Try
             With cn
@@ -430,10 +430,10 @@ Public Class fenlerenRibbon
                 End If
                 ' Connect is set by btnFile and cleared by DSNAnzeigen and by choosing a DSN. While
                 ' it holds a path, every read uses the UDL file and ignores cmdODBC.
-                If [Connect] = "" Then
+                If Connect = "" Then
                     .ConnectionString = "DSN=" & cmdODBC.Text
                 Else
-                    .ConnectionString = "FILE NAME=" & [Connect] & ";"
+                    .ConnectionString = "FILE NAME=" & Connect & ";"
                 End If
                 .CommandTimeout = 30
                 ' Keep the client cursor so that RecordCount and CopyFromRecordset see the whole
@@ -479,7 +479,7 @@ Public Class fenlerenRibbon
                             ' example, 3 fields give headings in A1:C1 and data from A2.
                             lIndex = 1
                             For iSpalte As Integer = 0 To rs.Fields.Count - 1
-                                ws.Cells(1, iSpalte + 1) = rs.Fields(iSpalte).Name.ToString
+                                ws.Cells(1, iSpalte + 1) = rs.Fields(iSpalte).Name
                                 ' Ends as the field count. It stays 1 when no headings are
                                 ' written.
                                 cBuchstabe = iSpalte + 1
@@ -630,7 +630,7 @@ Public Class fenlerenRibbon
             chkAutoFilter.Checked = False
         End If
     End Sub
-    Private Sub cmbLanguage_Click_1(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles cmbLanguage.Click
+    Private Sub cmbLanguage_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles cmbLanguage.Click
         ' The gallery labels are "DE" and "GB". "GB" falls through to the English branch.
         cmbLanguage.Image = cmbLanguage.SelectedItem.Image
         SpracheEinstellung(cmbLanguage.SelectedItem.Label)
