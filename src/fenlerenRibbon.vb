@@ -290,7 +290,7 @@ Public Class fenlerenRibbon
                 ' For loops below use as their bound.
                 .CursorLocation = ADODB.CursorLocationEnum.adUseClient
                 'Set the Catalog Active Connection
-                sGlobals = cnNew.ConnectionString
+                sConnectionString = cnNew.ConnectionString
 
                 .Open()
             End With

@@ -46,8 +46,8 @@ Public Class frmSQL
         Dim dsODBC As DataSet = New System.Data.DataSet
         Try
             ' The adapter opens and closes its own connection from the connection string in
-            ' sGlobals. The table name "Table" must match the grid's DataMember.
-            Dim daODBC As OdbcDataAdapter = New OdbcDataAdapter(txtSQL.Text, sGlobals)
+            ' sConnectionString. The table name "Table" must match the grid's DataMember.
+            Dim daODBC As OdbcDataAdapter = New OdbcDataAdapter(txtSQL.Text, sConnectionString)
             daODBC.Fill(dsODBC, "Table")
             ' "*" is always the first entry, ahead of the source's own columns.
             chkRecord.Items.Add("*")
@@ -96,7 +96,7 @@ Public Class frmSQL
         Try
             ' A fresh DataSet on each preview keeps earlier results from merging into the new
             ' ones.
-            daODBC = New OdbcDataAdapter(txtSQL.Text, sGlobals)
+            daODBC = New OdbcDataAdapter(txtSQL.Text, sConnectionString)
             daODBC.Fill(dsODBC, "Table")
 
             DBGrid.DataSource = dsODBC

@@ -8,7 +8,7 @@ Module modSeriennummer
     Public SQL As String = ""
     Public Connect As String = ""
     Public maxRecords As Byte = 20
-    Public sGlobals As String = ""
+    Public sConnectionString As String = ""
 
     Public Sub SeriennummerErstellen()
         ' Starting at 1 avoids Mod by zero; index 0 stays Nothing and the check skips it.

@@ -36,7 +36,7 @@ Public Class DataTests
         Assert.Equal({"Kunden", "Leer"}, Labels(Ribbon.cmdTable.Items))
         Assert.Equal({"Berliner"}, Labels(Ribbon.cmdView.Items))
         Assert.Empty(Ribbon.cmdProzeduren.Items)
-        Assert.Equal("DSN=" & Dsn, sGlobals)
+        Assert.Equal("DSN=" & Dsn, sConnectionString)
 
         ' MariaDB's driver gives its procedures no schema.
         StartMariaDb()

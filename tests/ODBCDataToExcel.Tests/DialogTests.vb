@@ -48,7 +48,7 @@ Public Class DialogTests
     <Fact>
     Public Sub Sql_MessagesForNoConnectionBrokenPreviewAndOkWithoutSelect()
         ChooseKunden()
-        sGlobals = "DSN=GibtEsNicht"
+        sConnectionString = "DSN=GibtEsNicht"
         Assert.Equal({"Fehler bei der Verbindung zur Datenbank"}, Answering(AddressOf Ribbon.btnSQL.PerformClick, Sub(f) f.Close()))
 
         ChooseKunden()
